@@ -162,7 +162,7 @@ Public Class MainForm
             OutputText.Text = "Starting Exposure"
             OutputText.Refresh()
             SBIGcam.FastReadout = False
-            SBIGcam.ReadoutMode = ReadoutMode.RM_1x1
+            SBIGcam.ReadoutMode = ReadoutModes.RM_1x1
             ' The light frame is read into ImageData first, and the dark frame is then subtracted
             ' in place.
             SBIGcam.GrabImage(CamImage, CType(0, SBIGDarkFrame))
@@ -201,7 +201,7 @@ Public Class MainForm
 
             OutputText.Text = "Performing Autocontrast"
             OutputText.Refresh()
-            SelectedColor = 1
+            SelectedColor = 0
             autocontrast(SelectedColor)
             OutputText.Text = "Drawing Image"
             OutputText.Refresh()
@@ -228,7 +228,7 @@ Public Class MainForm
         FocusMode = True
 
         SBIGcam.FastReadout = False
-        SBIGcam.ReadoutMode = ReadoutMode.RM_1x1
+        SBIGcam.ReadoutMode = ReadoutModes.RM_1x1
         ' The dark frame is taken once, with the exposure time last used, and subtracted from
         ' every frame.
         SBIGcam.GrabImage(CamImage, CType(1, SBIGDarkFrame))
@@ -265,7 +265,7 @@ Public Class MainForm
             OutputText.Text = "Separating Colors "
             OutputText.Refresh()
 
-            SelectedColor = 1
+            SelectedColor = 0
 
             OutputText.Text = "Drawing Image " & Str(FrameCounter)
             OutputText.Refresh()
@@ -1209,7 +1209,7 @@ Public Class MainForm
                 btnAbort.Visible = True
                 FocusMode = True
                 SBIGcam.FastReadout = False
-                SBIGcam.ReadoutMode = ReadoutMode.RM_1x1
+                SBIGcam.ReadoutMode = ReadoutModes.RM_1x1
                 ' One dark frame is taken before the series and reused for every exposure; the
                 ' status text pairs value 1 with the dark frame.
                 SBIGcam.GrabImage(CamImage, CType(1, SBIGDarkFrame))
@@ -1245,12 +1245,12 @@ Public Class MainForm
                         Next x
                     Next y
                     Application.DoEvents()
-                    SelectedColor = 1
+                    SelectedColor = 0
 
-                    autocontrast(1)
+                    autocontrast(0)
 
 
-                    RedrawImage(1)
+                    RedrawImage(0)
 
                     ' The file is saved from CamImage, so the dark subtraction written into
                     ' ImageData is not in it.

@@ -1,0 +1,189 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Drives the programs as a user would: menu items by their text, boxes and buttons by name, the
+''' mouse over a picture, and each modal dialog answered in turn by a timer while the program waits
+''' on it.
+''' </summary>
+Friend Module Ui
+    ''' <summary>
+    ''' A new empty working folder with no dot in its path, since the programs cut file names at the
+    ''' first dot.
+    ''' </summary>
+    Function NewFolder() As String
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), "ui" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Folder)
+        Environment.CurrentDirectory = Folder
+        Return Folder
+    End Function
+
+    ''' <summary>
+    ''' Starts the program of the form's assembly through its entry point, runs the check on its main
+    ''' window once that is shown, then closes it and returns it when the program has ended.
+    ''' </summary>
+    Function Start(Of T As Form)(ByVal Check As Action(Of T)) As T
+        Dim Main As T = Nothing, Failure As Exception = Nothing
+        Dim Before As Form() = Application.OpenForms.Cast(Of Form)().ToArray()
+        Dim Ticker As New Timer With {.Interval = 50}
+        AddHandler Ticker.Tick, Sub()
+                                    Main = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso Not Before.Contains(f))
+                                    If Main Is Nothing Then Exit Sub
+                                    Ticker.Stop()
+                                    Try
+                                        Check(Main)
+                                    Catch ex As Exception
+                                        Failure = ex
+                                    End Try
+                                    Main.Close()
+                                End Sub
+        Ticker.Start()
+        GetType(T).Assembly.EntryPoint.Invoke(Nothing, If(GetType(T).Assembly.EntryPoint.GetParameters().Length = 0, Nothing, {New String() {}}))
+        Ticker.Dispose()
+        If Failure IsNot Nothing Then Throw New Exception("The check failed", Failure)
+        Assert.NotNull(Main)
+        Return Main
+    End Function
+
+    Function Open(Of T As {Form, New})() As T
+        Dim Window As New T
+        Window.Show()
+        Application.DoEvents()
+        Return Window
+    End Function
+
+    ''' <summary>
+    ''' Clicks the menu item at the end of the path of menu texts, answering the dialogs it opens.
+    ''' </summary>
+    Sub Click(ByVal Window As Form, ByVal MenuPath As String, ParamArray Answers() As Action(Of Form))
+        Dim Items As ToolStripItemCollection = Window.Controls.OfType(Of MenuStrip)().First().Items
+        Dim Item As ToolStripMenuItem = Nothing
+        For Each Name As String In MenuPath.Split(">"c)
+            Item = Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = Name.Trim())
+            Items = Item.DropDownItems
+        Next
+        Using New Dialogs(Answers)
+            Item.PerformClick()
+        End Using
+    End Sub
+
+    Sub Press(ByVal Window As Form, ByVal ButtonName As String, ParamArray Answers() As Action(Of Form))
+        Using New Dialogs(Answers)
+            CType(Find(Window, ButtonName), Button).PerformClick()
+        End Using
+    End Sub
+
+    Function Find(ByVal Window As Control, ByVal Name As String) As Control
+        Return Window.Controls.Find(Name, True).Single()
+    End Function
+
+    ''' <summary>
+    ''' Moves the mouse to (X, Y) over the named control and returns what the named box then shows.
+    ''' </summary>
+    Function Hover(ByVal Window As Form, ByVal Over As String, ByVal X As Integer, ByVal Y As Integer, ByVal Readout As String) As String
+        GetType(Control).GetMethod("OnMouseMove", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(
+            Find(Window, Over), {New MouseEventArgs(MouseButtons.None, 0, X, Y, 0)})
+        Return Find(Window, Readout).Text
+    End Function
+
+    Function Pixel(ByVal Window As Form, ByVal Picture As String, ByVal X As Integer, ByVal Y As Integer) As Color
+        Return CType(CType(Find(Window, Picture), PictureBox).Image, Bitmap).GetPixel(X, Y)
+    End Function
+
+    Function Grey(ByVal Level As Integer) As Color
+        Return Color.FromArgb(Level, Level, Level)
+    End Function
+
+    ''' <summary>
+    ''' Types into an input box or a file dialog's name field and presses OK, Open or Save.
+    ''' </summary>
+    Function Enter(ByVal Text As String) As Action(Of Form)
+        Return Sub(Dialog)
+                   Dim Field As Control = All(Of ComboBox)(Dialog).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                   If Field Is Nothing Then Field = All(Of TextBox)(Dialog).First()
+                   Field.Text = Text
+                   PressButton(Dialog, "OK", "Open", "Save")
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' Checks that a message box says the text, then presses OK.
+    ''' </summary>
+    Function Says(ByVal Text As String) As Action(Of Form)
+        Return Sub(Dialog)
+                   Dim Shown As Object = Dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(Dialog)
+                   Assert.Equal(Text, Shown)
+                   PressButton(Dialog, "OK")
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' Fills the named boxes of one of the programs' own dialogs, then presses the button.
+    ''' </summary>
+    Function Fill(ByVal ButtonText As String, ParamArray NamesAndValues() As String) As Action(Of Form)
+        Return Sub(Dialog)
+                   For i As Integer = 0 To NamesAndValues.Length - 1 Step 2
+                       Find(Dialog, NamesAndValues(i)).Text = NamesAndValues(i + 1)
+                   Next
+                   PressButton(Dialog, ButtonText)
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' Checks the named boxes of a dialog as it opens, then presses the button.
+    ''' </summary>
+    Function Shows(ByVal ButtonText As String, ParamArray NamesAndValues() As String) As Action(Of Form)
+        Return Sub(Dialog)
+                   For i As Integer = 0 To NamesAndValues.Length - 1 Step 2
+                       Assert.Equal(NamesAndValues(i + 1), Find(Dialog, NamesAndValues(i)).Text)
+                   Next
+                   PressButton(Dialog, ButtonText)
+               End Sub
+    End Function
+
+    Private Sub PressButton(ByVal Dialog As Form, ParamArray Texts() As String)
+        All(Of Button)(Dialog).First(Function(b) Texts.Contains(b.Text.Replace("&", ""))).PerformClick()
+    End Sub
+
+    Private Function All(Of T As Control)(ByVal Parent As Control) As IEnumerable(Of T)
+        Return Parent.Controls.Cast(Of Control)().SelectMany(Function(c) All(Of T)(c).Concat(If(TypeOf c Is T, {CType(c, T)}, {})))
+    End Function
+
+    ''' <summary>
+    ''' Answers the modal dialogs that open while it lives, in order, and fails when one is left
+    ''' unanswered or an unexpected one opens.
+    ''' </summary>
+    Private Class Dialogs
+        Implements IDisposable
+        Private ReadOnly Answers As Queue(Of Action(Of Form))
+        Private ReadOnly Answered As New List(Of Form)
+        Private WithEvents Ticker As New Timer With {.Interval = 50}
+        Private Failure As Exception
+
+        Sub New(ByVal Answers() As Action(Of Form))
+            Me.Answers = New Queue(Of Action(Of Form))(Answers)
+            Ticker.Start()
+        End Sub
+
+        Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
+            Dim Dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(
+                Function(f) f.Modal AndAlso f.Visible AndAlso Not Answered.Contains(f))
+            If Dialog Is Nothing Then Exit Sub
+            Answered.Add(Dialog)
+            Try
+                If Answers.Count = 0 Then Throw New Exception("Unexpected dialog " & Dialog.GetType().Name & " " & Dialog.Text)
+                Answers.Dequeue()(Dialog)
+            Catch ex As Exception
+                If Failure Is Nothing Then Failure = ex
+                Dialog.DialogResult = DialogResult.Cancel
+            End Try
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Ticker.Dispose()
+            If Failure IsNot Nothing Then Throw New Exception("A dialog failed", Failure)
+            Assert.True(Answers.Count = 0, Answers.Count & " dialog(s) never opened")
+        End Sub
+    End Class
+End Module
