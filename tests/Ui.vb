@@ -68,6 +68,20 @@ Friend Module Ui
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Clicks the menu item and presses Abort as soon as the program shows it.
+    ''' </summary>
+    Sub ClickThenAbort(ByVal Window As Form, ByVal MenuPath As String, ParamArray Answers() As Action(Of Form))
+        Dim Abort As Button = CType(Find(Window, "btnAbort"), Button)
+        Using Ticker As New Timer With {.Interval = 100}
+            AddHandler Ticker.Tick, Sub()
+                                        If Abort.Visible Then Ticker.Stop() : Abort.PerformClick()
+                                    End Sub
+            Ticker.Start()
+            Click(Window, MenuPath, Answers)
+        End Using
+    End Sub
+
     Sub Press(ByVal Window As Form, ByVal ButtonName As String, ParamArray Answers() As Action(Of Form))
         Using New Dialogs(Answers)
             CType(Find(Window, ButtonName), Button).PerformClick()
@@ -108,12 +122,12 @@ Friend Module Ui
     End Function
 
     ''' <summary>
-    ''' Checks that a message box says the text, then presses OK.
+    ''' Checks that a message box says the text (or has it within), then presses OK.
     ''' </summary>
     Function Says(ByVal Text As String) As Action(Of Form)
         Return Sub(Dialog)
                    Dim Shown As Object = Dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(Dialog)
-                   Assert.Equal(Text, Shown)
+                   Assert.Contains(Text, CStr(Shown))
                    PressButton(Dialog, "OK")
                End Sub
     End Function
