@@ -96,7 +96,6 @@ Public Class ElleDorMainForm
         B5 = 0.94451
         B6 = -0.040919
         LambdaNaught = 2840
-        WaveScaleFactor = 1
         m_PicData = New Bitmap(649, 122, PixelFormat.Format24bppRgb)
         m_GraphData = New Bitmap(650, 260, PixelFormat.Format24bppRgb)
         m_BinnedData = New Bitmap(292, 260, PixelFormat.Format24bppRgb)
