@@ -25,21 +25,14 @@ Public Class ElleDorSpecTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("SBIG_CAMERA_SCENE", Nothing)
-        Window.Dispose()
+        Close(Window)
     End Sub
 
     ''' <summary>
-    ''' Writes a 648 × 121 SBIG frame with the given pixel value at each column and row (0-based), and
-    ''' Background 100 and Range 2550 in its header.
+    ''' A 648 × 121 frame with Background 100 and Range 2550 in its header.
     ''' </summary>
     Private Function Sbig(ByVal Name As String, ByVal Value As Func(Of Integer, Integer, Integer)) As String
-        Dim Image As New SBIGImage With {.Height = 121, .Background = 100, .Range = 2550}
-        ReDim Image.PixelData(648 * 121 - 1)
-        For Index As Integer = 0 To Image.PixelData.Length - 1
-            Image.PixelData(Index) = CUShort(Value(Index Mod 648, Index \ 648))
-        Next
-        Image.SaveImage(Path.Combine(Folder, Name), SBIGImageFormat.SBIGSBI)
-        Return Path.Combine(Folder, Name)
+        Return Ui.Sbig(Name, 121, Value, 100, 2550)
     End Function
 
     ''' <summary>

@@ -23,19 +23,11 @@ Public Class HyperSpectralImagingTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("SBIG_CAMERA_SCENE", Nothing)
-        Window.Dispose()
+        Close(Window)
     End Sub
 
-    ''' <summary>
-    ''' Writes a 648 × 486 SBIG frame with the given pixel value at each column and row (0-based).
-    ''' </summary>
     Private Function Sbig(ByVal Name As String, ByVal Value As Func(Of Integer, Integer, Integer)) As String
-        Dim Image As New SBIGImage
-        For Index As Integer = 0 To Image.PixelData.Length - 1
-            Image.PixelData(Index) = CUShort(Value(Index Mod 648, Index \ 648))
-        Next
-        Image.SaveImage(Path.Combine(Folder, Name), SBIGImageFormat.SBIGSBI)
-        Return Path.Combine(Folder, Name)
+        Return Ui.Sbig(Name, 486, Value)
     End Function
 
     ''' <summary>

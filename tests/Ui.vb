@@ -46,6 +46,35 @@ Friend Module Ui
         Return Main
     End Function
 
+    ''' <summary>
+    ''' Writes a 648-wide SBIG frame into the working folder with the given pixel value at each column
+    ''' and row (0-based), and returns its full name.
+    ''' </summary>
+    Function Sbig(ByVal Name As String, ByVal Height As Integer, ByVal Value As Func(Of Integer, Integer, Integer),
+                  Optional ByVal Background As UInteger = 0, Optional ByVal Range As UInteger = 0) As String
+        Dim Image As New Aplegen.CameraLib.SBIGImage With {.Height = Height, .Background = Background, .Range = Range}
+        ReDim Image.PixelData(648 * Height - 1)
+        For Index As Integer = 0 To Image.PixelData.Length - 1
+            Image.PixelData(Index) = CUShort(Value(Index Mod 648, Index \ 648))
+        Next
+        Image.SaveImage(Path.GetFullPath(Name), Aplegen.CameraLib.SBIGImageFormat.SBIGSBI)
+        Return Path.GetFullPath(Name)
+    End Function
+
+    Sub Close(ByVal Window As Form)
+        Window.Dispose()
+        Settle()
+    End Sub
+
+    ''' <summary>
+    ''' Lets the finalizers run while nothing draws: Mono's drawing library can corrupt its font cache
+    ''' when the finalizer thread frees fonts as a window draws text.
+    ''' </summary>
+    Private Sub Settle()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+    End Sub
+
     Function Open(Of T As {Form, New})() As T
         Dim Window As New T
         Window.Show()
@@ -196,6 +225,7 @@ Friend Module Ui
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Ticker.Dispose()
+            Settle()
             If Failure IsNot Nothing Then Throw New Exception("A dialog failed", Failure)
             Assert.True(Answers.Count = 0, Answers.Count & " dialog(s) never opened")
         End Sub
