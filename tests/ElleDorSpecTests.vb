@@ -88,20 +88,12 @@ Public Class ElleDorSpecTests
 
     <Fact>
     Public Sub LoadFitsImageReadsTheFixedFileAndWritesItsHeader()
-        Dim Cards As String = String.Concat({"SIMPLE  = T", "BITPIX  = 16", "NAXIS1  = 640", "NAXIS2  = 480", "END"}.Select(Function(c) c.PadRight(80)))
-        Using Writer As New BinaryWriter(File.Create("C:\Images12\VBTest\Sample.fit"))
-            Writer.Write(Text.Encoding.ASCII.GetBytes(Cards.PadRight(2880)))
-            For Index As Integer = 0 To 640 * 480 - 1
-                ' Big-endian signed: 0x80 0x00 + column reads back as 32768 - 32768 + column.
-                Writer.Write(CByte(128))
-                Writer.Write(CByte(Index Mod 640 Mod 256))
-            Next
-        End Using
+        Fits("C:\Images12\VBTest\Sample.fit", 640, 480, Function(Column, Row) Column Mod 256)
         Click(Window, "File I/O > Load Fits Image")
         ' Picture column 200 holds file column 199.
         Assert.StartsWith(" 200,  60=  199", ReadOut(200, 60))
         Assert.StartsWith(" 1: SIMPLE  = T", File.ReadAllText("C:\Images12\VBTest\FitsHeader.txt"))
-        Assert.Contains(" 5: END", File.ReadAllText("C:\Images12\VBTest\FitsHeader.txt"))
+        Assert.Contains(" 6: END", File.ReadAllText("C:\Images12\VBTest\FitsHeader.txt"))
     End Sub
 
     <Fact>

@@ -30,23 +30,8 @@ Public Class HyperSpectralImagingTests
         Return Ui.Sbig(Name, 486, Value)
     End Function
 
-    ''' <summary>
-    ''' Writes a 648 × 486 FITS frame of 16-bit signed big-endian pixels that the program reads back
-    ''' as the given value (it adds 32768).
-    ''' </summary>
     Private Function Fits(ByVal Name As String, ByVal Value As Func(Of Integer, Integer, Integer)) As String
-        Dim Cards As String = String.Concat({"SIMPLE  = T", "BITPIX  = 16", "NAXIS   = 2", "NAXIS1  = 648", "NAXIS2  = 486", "END"}.Select(Function(c) c.PadRight(80)))
-        Using Writer As New BinaryWriter(File.Create(Path.Combine(Folder, Name)))
-            Writer.Write(Text.Encoding.ASCII.GetBytes(Cards.PadRight(2880)))
-            For Row As Integer = 0 To 485
-                For Column As Integer = 0 To 647
-                    Dim Word As Integer = Value(Column, Row) - 32768
-                    Writer.Write(CByte((Word >> 8) And 255))
-                    Writer.Write(CByte(Word And 255))
-                Next
-            Next
-        End Using
-        Return Path.Combine(Folder, Name)
+        Return Ui.Fits(Name, 648, 486, Value)
     End Function
 
     Private Function ColumnRamp(ByVal Column As Integer, ByVal Row As Integer) As Integer

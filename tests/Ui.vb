@@ -61,6 +61,25 @@ Friend Module Ui
         Return Path.GetFullPath(Name)
     End Function
 
+    ''' <summary>
+    ''' Writes a FITS frame of 16-bit signed big-endian pixels into the working folder that the
+    ''' programs read back as the given value (they add 32768), and returns its full name.
+    ''' </summary>
+    Function Fits(ByVal Name As String, ByVal Width As Integer, ByVal Height As Integer, ByVal Value As Func(Of Integer, Integer, Integer)) As String
+        Dim Cards As String = String.Concat({"SIMPLE  = T", "BITPIX  = 16", "NAXIS   = 2", "NAXIS1  = " & Width, "NAXIS2  = " & Height, "END"}.Select(Function(c) c.PadRight(80)))
+        Using Writer As New BinaryWriter(File.Create(Path.GetFullPath(Name)))
+            Writer.Write(Text.Encoding.ASCII.GetBytes(Cards.PadRight(2880)))
+            For Row As Integer = 0 To Height - 1
+                For Column As Integer = 0 To Width - 1
+                    Dim Word As Integer = Value(Column, Row) - 32768
+                    Writer.Write(CByte((Word >> 8) And 255))
+                    Writer.Write(CByte(Word And 255))
+                Next
+            Next
+        End Using
+        Return Path.GetFullPath(Name)
+    End Function
+
     Sub Close(ByVal Window As Form)
         Window.Dispose()
         Settle()
@@ -111,8 +130,8 @@ Friend Module Ui
         End Using
     End Sub
 
-    Sub Press(ByVal Window As Form, ByVal ButtonName As String, ParamArray Answers() As Action(Of Form))
-        Using New Dialogs(Answers)
+    Sub Press(ByVal Window As Form, ByVal ButtonName As String)
+        Using New Dialogs({})
             CType(Find(Window, ButtonName), Button).PerformClick()
         End Using
     End Sub
