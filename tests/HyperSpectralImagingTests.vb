@@ -62,6 +62,7 @@ Public Class HyperSpectralImagingTests
         Click(Window, "File I/O > Load Fits Image", Enter(Fits("ramp.fit", AddressOf ColumnRamp)))
         Assert.Equal("1056", Find(Window, "BackTextBox").Text)
         Assert.Equal("576", Find(Window, "RangeTextBox").Text)
+        Assert.Equal(Grey(108), Pixel(Window, "PicData", 300, 10))
         Assert.Equal(" 300,  10=  1299", ReadOut(300, 10))
     End Sub
 

@@ -101,7 +101,7 @@ Public Class MainForm
         LRGBMode = False
         FitsFile = False
         FlatLoaded = False
-        Monochrome = False
+        Monochrome = True
         InProcessError = False
         InProcess = False
 
