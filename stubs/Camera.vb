@@ -10,19 +10,24 @@ Public Class Camera
     Public FastReadout As Boolean
     Public ReadoutMode As ReadoutModes
     Private Scene As SBIGImage
+    Private SceneFile As String
 
     ''' <summary>
-    ''' Throws when SBIG_CAMERA_SCENE is not set or its file is missing, as a driver does with no
-    ''' camera on the bus.
+    ''' Throws when SBIG_CAMERA_SCENE is not set, as a driver does that cannot be opened.
     ''' </summary>
     Public Sub OpenDriver(ByVal DeviceType As SBIG_DEVICE_TYPE)
-        Dim SceneImage As New SBIGImage
-        SceneImage.OpenImage(Environment.GetEnvironmentVariable("SBIG_CAMERA_SCENE"))
-        Scene = SceneImage
+        SceneFile = Environment.GetEnvironmentVariable("SBIG_CAMERA_SCENE")
+        If SceneFile Is Nothing Then Throw New InvalidOperationException("No camera driver")
     End Sub
 
+    ''' <summary>
+    ''' Fails, as with no camera on the bus, when the scene file is missing.
+    ''' </summary>
     Public Function EstablishLink() As Boolean
-        Return Scene IsNot Nothing
+        If Not IO.File.Exists(SceneFile) Then Return False
+        Scene = New SBIGImage
+        Scene.OpenImage(SceneFile)
+        Return True
     End Function
 
     ''' <summary>

@@ -9,8 +9,7 @@ Imports System.Reflection
 ''' </summary>
 Friend Module Ui
     ''' <summary>
-    ''' A new empty working folder with no dot in its path, since the programs cut file names at the
-    ''' first dot.
+    ''' A new empty working folder.
     ''' </summary>
     Function NewFolder() As String
         Dim Folder As String = Path.Combine(Path.GetTempPath(), "ui" & Guid.NewGuid().ToString("N"))
@@ -63,10 +62,13 @@ Friend Module Ui
 
     ''' <summary>
     ''' Writes a FITS frame of 16-bit signed big-endian pixels into the working folder that the
-    ''' programs read back as the given value (they add 32768), and returns its full name.
+    ''' programs read back as the given value (they add 32768), and returns its full name. Comment
+    ''' cards stand before END; 30 of them make a header of 36 cards that fills its 2880-byte block.
     ''' </summary>
-    Function Fits(ByVal Name As String, ByVal Width As Integer, ByVal Height As Integer, ByVal Value As Func(Of Integer, Integer, Integer)) As String
-        Dim Cards As String = String.Concat({"SIMPLE  = T", "BITPIX  = 16", "NAXIS   = 2", "NAXIS1  = " & Width, "NAXIS2  = " & Height, "END"}.Select(Function(c) c.PadRight(80)))
+    Function Fits(ByVal Name As String, ByVal Width As Integer, ByVal Height As Integer, ByVal Value As Func(Of Integer, Integer, Integer),
+                  Optional ByVal Comments As Integer = 0) As String
+        Dim Cards As String = String.Concat({"SIMPLE  = T", "BITPIX  = 16", "NAXIS   = 2", "NAXIS1  = " & Width, "NAXIS2  = " & Height}.Concat(
+            Enumerable.Repeat("COMMENT", Comments)).Concat({"END"}).Select(Function(c) c.PadRight(80)))
         Using Writer As New BinaryWriter(File.Create(Path.GetFullPath(Name)))
             Writer.Write(Text.Encoding.ASCII.GetBytes(Cards.PadRight(2880)))
             For Row As Integer = 0 To Height - 1
@@ -233,13 +235,18 @@ Friend Module Ui
                 Function(f) f.Modal AndAlso f.Visible AndAlso Not Answered.Contains(f))
             If Dialog Is Nothing Then Exit Sub
             Answered.Add(Dialog)
-            Try
-                If Answers.Count = 0 Then Throw New Exception("Unexpected dialog " & Dialog.GetType().Name & " " & Dialog.Text)
-                Answers.Dequeue()(Dialog)
-            Catch ex As Exception
-                If Failure Is Nothing Then Failure = ex
-                Dialog.DialogResult = DialogResult.Cancel
-            End Try
+            Dim Answer As Action(Of Form) = If(Answers.Count = 0, Nothing, Answers.Dequeue())
+            ' Answered from the message loop, so that the ticker, which Mono does not fire again
+            ' while it ticks, can answer a dialog that this answer opens.
+            Dialog.BeginInvoke(New Action(Sub()
+                                              Try
+                                                  If Answer Is Nothing Then Throw New Exception("Unexpected dialog " & Dialog.GetType().Name & " " & Dialog.Text)
+                                                  Answer(Dialog)
+                                              Catch ex As Exception
+                                                  If Failure Is Nothing Then Failure = ex
+                                                  Dialog.DialogResult = DialogResult.Cancel
+                                              End Try
+                                          End Sub))
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
