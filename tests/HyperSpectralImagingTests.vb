@@ -59,7 +59,8 @@ Public Class HyperSpectralImagingTests
 
     <Fact>
     Public Sub LoadFitsImageReadsBigEndianFrame()
-        Click(Window, "File I/O > Load Fits Image", Enter(Fits("ramp.fit", AddressOf ColumnRamp)))
+        ' A header of 36 cards fills its block exactly, and the pixels follow it with no padding.
+        Click(Window, "File I/O > Load Fits Image", Enter(Ui.Fits("ramp.fit", 648, 486, AddressOf ColumnRamp, 30)))
         Assert.Equal("1056", Find(Window, "BackTextBox").Text)
         Assert.Equal("576", Find(Window, "RangeTextBox").Text)
         Assert.Equal(Grey(108), Pixel(Window, "PicData", 300, 10))
@@ -85,22 +86,30 @@ Public Class HyperSpectralImagingTests
 
     ''' <summary>
     ''' Frame k of the series reads 1000k + 2 × column, so band b, the mean of columns 75b..75b + 5,
-    ''' is 1000k + 150b + 3 in column k of the band image.
+    ''' is 1000k + 150b + 3 in column k of the band image. The series lies in a folder whose name has
+    ''' a dot.
     ''' </summary>
     Private Sub ProcessSeries(ByVal Write As Func(Of String, Func(Of Integer, Integer, Integer), String), ByVal Extension As String, ByVal LoadItem As String)
+        Directory.CreateDirectory("scans.1")
         For Frame As Integer = 1 To 3
-            Write("scan00" & Frame & Extension, Function(Column, Row) 1000 * Frame + 2 * Column)
+            Write(Path.Combine("scans.1", "scan00" & Frame & Extension), Function(Column, Row) 1000 * Frame + 2 * Column)
         Next
-        Click(Window, "File I/O > " & LoadItem, Enter(Path.Combine(Folder, "scan001" & Extension)))
+        Click(Window, "File I/O > " & LoadItem, Enter(Path.Combine(Folder, "scans.1", "scan001" & Extension)))
         Click(Window, "File I/O > Process Folder", Says("scan004" & Extension), Says("Spectral data has now been parsed into band image data"))
         Assert.Equal(" 3", Find(Window, "txtFrameCounter").Text)
     End Sub
 
     <Fact>
     Public Sub ProcessFolderOfSbigSeriesFillsOneBandColumnPerFrame()
+        ' Before a file is opened there is no series to follow.
+        Click(Window, "File I/O > Process Folder", Says("Open the first file of the series"))
+        ' A refused shift is not kept for the series.
+        Click(Window, "Tools > Set Small Spectral Rotation", Enter("12"), Says("Shift rate must be no greater than +/- 10!"))
         ProcessSeries(AddressOf Sbig, ".SBIG", "Load SBIG ST-i Image")
-        ' The series ends by showing band 5.
+        ' The series ends by showing band 5, unshifted from the first row to the last.
         Assert.Equal(" 2,  10=  2753", ReadOut(2, 10))
+        Assert.Equal(" 2,  1=  2753", ReadOut(2, 1))
+        Assert.Equal(" 2,  486=  2753", ReadOut(2, 486))
         Assert.Equal(" 4,  10=  0", ReadOut(4, 10))
     End Sub
 
@@ -128,10 +137,10 @@ Public Class HyperSpectralImagingTests
     <Fact>
     Public Sub SaveHyperSpectralComponentsWritesEightBandFiles()
         ProcessSeries(AddressOf Sbig, ".SBIG", "Load SBIG ST-i Image")
-        Click(Window, "File I/O > Save HyperSpectral Components", Enter(Path.Combine(Folder, "bands.SBIG")))
+        Click(Window, "File I/O > Save HyperSpectral Components", Enter(Path.Combine(Folder, "scans.1", "bands.SBIG")))
         For Band As Integer = 1 To 8
             Dim Image As New SBIGImage
-            Image.OpenImage(Path.Combine(Folder, "bands00" & Band & ".SBIG"))
+            Image.OpenImage(Path.Combine(Folder, "scans.1", "bands00" & Band & ".SBIG"))
             ' Column 2 (index 1) holds frame 2.
             Assert.Equal(2000 + 150 * Band + 3, CInt(Image.PixelData(1 + 9 * 648)))
         Next
@@ -143,10 +152,11 @@ Public Class HyperSpectralImagingTests
         Assert.Equal(" 647,  100=  1099", ReadOut(647, 100))
         Click(Window, "Tools > Set Small Spectral Rotation", Enter("12"), Says("Shift rate must be no greater than +/- 10!"))
         Assert.Equal(" 647,  100=  1099", ReadOut(647, 100))
-        ' Row y takes row y + 1 - CInt(3 × x / 648): one row down at the left, two up at the right.
+        Click(Window, "Tools > Set Small Spectral Rotation", Fill("Cancel"))
+        ' Row y takes row y - CInt(3 × x / 648): unmoved at the left, three down at the right.
         Click(Window, "Tools > Set Small Spectral Rotation", Enter("3"))
-        Assert.Equal(" 1,  100=  1100", ReadOut(1, 100))
-        Assert.Equal(" 647,  100=  1097", ReadOut(647, 100))
+        Assert.Equal(" 1,  100=  1099", ReadOut(1, 100))
+        Assert.Equal(" 647,  100=  1096", ReadOut(647, 100))
     End Sub
 
     <Fact>
@@ -166,6 +176,12 @@ Public Class HyperSpectralImagingTests
     Public Sub SetBandsWarnsOfALowLimitAboveTheHighOneAndSavesAnyway()
         Click(Window, "Tools > Set Bands", Fill("Done", "Band2Low", "200"), Says("High Limits must be equal to or greater than Low Limits"))
         Assert.Equal("200", File.ReadAllLines("BandLimitData.txt")(1))
+        ' A box that holds no number keeps the dialog open and changes no limit.
+        Click(Window, "Tools > Set Bands", Sub(Dialog)
+                                                 Fill("Done", "Band1Low", "70", "Band3High", "")(Dialog)
+                                                 Fill("Cancel")(Dialog)
+                                             End Sub, Says("Values must be numbers of 0 or more"))
+        Assert.Equal({75UI, 200UI}, {MainForm.BandLowLimit(1), MainForm.BandLowLimit(2)})
     End Sub
 
     <Fact>
@@ -199,6 +215,12 @@ Public Class HyperSpectralImagingTests
         Assert.Equal("1000", Find(Window, "BackTextBox").Text)
         Assert.Equal("510", Find(Window, "RangeTextBox").Text)
         Assert.Equal(Grey(150), Pixel(Window, "PicData", 301, 10))
+        ' A box that holds no number keeps the dialog open and changes neither value.
+        Click(Window, "Display > Adjust Contrast", Sub(Dialog)
+                                                         Fill("Do It!", "txtBackground", "900", "txtRange", "")(Dialog)
+                                                         Fill("Cancel")(Dialog)
+                                                     End Sub, Says("Values must be numbers of 0 or more"))
+        Assert.Equal("1000", Find(Window, "BackTextBox").Text)
     End Sub
 
     ''' <summary>
@@ -212,6 +234,9 @@ Public Class HyperSpectralImagingTests
 
     <Fact>
     Public Sub EstablishLinkWithoutACameraSaysSoAndExposuresAreRefused()
+        Click(Window, "ST-i Camera > Establish Link", Says("No camera was found"))
+        ' The driver opens, but no camera answers on the link.
+        Environment.SetEnvironmentVariable("SBIG_CAMERA_SCENE", Path.Combine(Folder, "missing.SBIG"))
         Click(Window, "ST-i Camera > Establish Link", Says("No camera was found"))
         Click(Window, "ST-i Camera > Take Exposure", Says("No camera connected!"))
     End Sub
@@ -243,16 +268,17 @@ Public Class HyperSpectralImagingTests
     <Fact>
     Public Sub CaptureSavesTheNumberedSeriesAndShowsEachFrame()
         Link()
-        Click(Window, "ST-i Camera > Capture and Save a Series", Enter("2"), Enter("2"), Enter(Path.Combine(Folder, "night.SBIG")))
+        Directory.CreateDirectory("frames.1")
+        Click(Window, "ST-i Camera > Capture and Save a Series", Enter("2"), Enter("2"), Enter(Path.Combine(Folder, "frames.1", "night.SBIG")))
         Assert.Equal("Capture Mode Ended", Find(Window, "OutputText").Text)
         Assert.Equal(" 300,  10=  2698", ReadOut(300, 10))
         Assert.Equal("2224", Find(Window, "BackTextBox").Text)
         For Each Name As String In {"night001.SBIG", "night002.SBIG"}
             Dim Image As New SBIGImage
-            Image.OpenImage(Path.Combine(Folder, Name))
+            Image.OpenImage(Path.Combine(Folder, "frames.1", Name))
             ' Saved as grabbed, before the dark frame is subtracted.
             Assert.Equal(1000 + 2 * 1299, CInt(Image.PixelData(299 + 9 * 648)))
         Next
-        Assert.False(File.Exists(Path.Combine(Folder, "night003.SBIG")))
+        Assert.False(File.Exists(Path.Combine(Folder, "frames.1", "night003.SBIG")))
     End Sub
 End Class

@@ -14,8 +14,9 @@ Module ElleDorColorMathRoutines
     Public Sub AverageImage(ByVal Image(,) As UInt32, ByRef AverageValue As Single)
         Dim i, j As Int32
         Dim summ As Single = 0.0F
-        For j = 0 To 486
-            For i = 0 To 648
+        ' Only the 648 × 486 image pixels are summed, row and column 0 being unused.
+        For j = 1 To 486
+            For i = 1 To 648
                 summ = summ + Image(i, j)
             Next i
         Next j

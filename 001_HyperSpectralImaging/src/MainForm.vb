@@ -132,9 +132,13 @@ Public Class MainForm
 
         Dim success As Boolean
 
-        ' Set once the driver opens; the exposure commands check only this flag.
-        CameraConnected = True
+        ' Set once the link is made; the exposure commands check only this flag.
         success = SBIGcam.EstablishLink()
+        CameraConnected = success
+        If Not success Then
+            MessageBox.Show("No camera was found")
+            Exit Sub
+        End If
         OutputText.Text = "Link Established"
     End Sub
 
@@ -465,10 +469,10 @@ Public Class MainForm
             Loop
             ' After the END card the header is padded to a multiple of 2880 bytes. For example, 20
             ' cards are 1600 bytes, so 2880 - 1600 = 1280 pad bytes are skipped before the pixel
-            ' data.
+            ' data; 36 cards fill the block and nothing is skipped.
             WordNumber = WordNumber * 80 ' length of a card (in bytes)
             CharacterNumber = WordNumber Mod 2880 ' now only the leftover bytes past a multiple of 2880
-            CharacterNumber = 2880 - CharacterNumber
+            CharacterNumber = (2880 - CharacterNumber) Mod 2880
             FileStream.Read(HeaderData, 0, CharacterNumber)
             row = 0
             ' Each row is 648 words, 1296 bytes. Reading stops after 486 rows or at end of file.
@@ -491,6 +495,7 @@ Public Class MainForm
             FileStream.Close()
             FileStream.Dispose()
         Catch
+            FileStream.Close()
             ' During folder processing, errors are signalled through InProcessError instead of a
             ' dialog, and ProcessSavedImages decides how to report them.
             If InProcess = True Then
@@ -780,6 +785,14 @@ Public Class MainForm
         Dim FileNumberString, FileString, Extension As String
         Dim TimerSW As New Stopwatch
 
+        ' The series follows the file last opened, whose name ends in three digits before its
+        ' extension.
+        n = InStrRev(OpenFileDialog1.FileName, ".")
+        If n < 4 OrElse Not Mid(OpenFileDialog1.FileName, n - 3, 3) Like "###" Then
+            MessageBox.Show("Open the first file of the series (NAME001.SBIG or NAME001.fit) first")
+            Exit Sub
+        End If
+
         Extension = "Nada"
         SelectedColor = 3
 
@@ -805,10 +818,9 @@ Public Class MainForm
 
         AutoFileName = OpenFileDialog1.FileName
         FileNameString = AutoFileName
-        ' The name must end in three digits just before the first '.'. For "scan017.fit", n = 8,
-        ' the number is Mid(…, 5, 3) = "017", the base is "scan" and the extension is ".fit". A
-        ' non-digit there throws InvalidCastException.
-        n = InStr(FileNameString, ".")
+        ' The name ends in three digits just before the last '.'. For "scan017.fit", n = 8, the
+        ' number is Mid(…, 5, 3) = "017", the base is "scan" and the extension is ".fit".
+        n = InStrRev(FileNameString, ".")
         fileindex = Mid(FileNameString, n - 3, 3)
         AutoFileNumber = fileindex
         FileScanData = "Frame Thresh Sharp     DX     DY   Used?" & TWrap
@@ -818,9 +830,9 @@ Public Class MainForm
         AutoFileNumber = 0
         FocusMode = True
 
-        If (InStr(FileNameString, ".")) Then
-            AutoFileName = Mid(FileNameString, 1, InStr(FileNameString, ".") - 4)
-            Extension = Mid(FileNameString, InStr(FileNameString, "."))
+        If (InStrRev(FileNameString, ".")) Then
+            AutoFileName = Mid(FileNameString, 1, InStrRev(FileNameString, ".") - 4)
+            Extension = Mid(FileNameString, InStrRev(FileNameString, "."))
         End If
 
         ' Only ".fit" and ".FIT" go to the FITS loader; every other extension goes to
@@ -831,7 +843,7 @@ Public Class MainForm
             FitsFile = False
         End If
 
-        n = InStr(FileNameString, ".")
+        n = InStrRev(FileNameString, ".")
         fileindex = Mid(FileNameString, n - 3, 3)
         AutoFileNumber = fileindex
         TimerSW.Start()
@@ -1147,7 +1159,7 @@ Public Class MainForm
             For y = 0 To 485
                 For x = 0 To 647
                     FlatImageData(x + 1, y + 1) = ImageData(x + 1, y + 1)
-                    If FlatImageData(x + 1, y + 1) < 200 Then FlatImageData(x + 1, y + 1) = FlatImageData(x - 1, y - 1)
+                    If FlatImageData(x + 1, y + 1) < 200 Then FlatImageData(x + 1, y + 1) = FlatImageData(x, y)
                 Next
             Next
 
@@ -1194,10 +1206,10 @@ Public Class MainForm
                 If SaveFileDialog1.ShowDialog <> DialogResult.Cancel Then
                     FileName = SaveFileDialog1.FileName
                 End If
-                ' The name is cut at the first '.', so "C:\data\scan.SBIG" becomes "C:\data\scan"
+                ' The name is cut at the last '.', so "C:\data\scan.SBIG" becomes "C:\data\scan"
                 ' and frames are saved as scan001.SBIG, scan002.SBIG and so on. On Cancel FileName
                 ' stays empty, and the names become "001.SBIG" and so on in the current directory.
-                Dim n As Integer = InStr(FileName, ".")
+                Dim n As Integer = InStrRev(FileName, ".")
                 If n > 0 Then FileName = Mid(FileName, 1, n - 1)
 
                 TimerSW = New Stopwatch
@@ -1307,17 +1319,19 @@ Public Class MainForm
 
 
         StringInput = InputBox("Enter Shift at Right Edge (minus shifts pixels up)", "Spectral Shift", "0.0")
-        ShiftRate = CSng(StringInput)
-        If Math.Abs(ShiftRate) > 10 Then
+        ' Cancel, non-numeric input and a refused shift leave ShiftRate as it was.
+        If Not IsNumeric(StringInput) Then Exit Sub
+        If Math.Abs(CSng(StringInput)) > 10 Then
             MsgBox("Shift rate must be no greater than +/- 10!")
             Exit Sub
         End If
+        ShiftRate = CSng(StringInput)
 
         For y = 1 To 486
             For x = 1 To 648
                 ' Same mapping as RotateImage. ShiftRate stays set and is also applied during
                 ' later folder processing.
-                yNew = y - CInt(ShiftRate * (x / 648)) + 1
+                yNew = y - CInt(ShiftRate * (x / 648))
                 If yNew > 0 And yNew < 487 Then
                     NewImageData(x, y) = ImageData(x, yNew)
                 Else
@@ -1346,8 +1360,8 @@ Public Class MainForm
         For y = 1 To 486
             For x = 1 To 648
                 ' CInt rounds halves to even. With ShiftRate 3 at x = 324, CInt(1.5) = 2, so yNew
-                ' = y - 1; at x = 648, yNew = y - 2.
-                yNew = y - CInt(ShiftRate * (x / 648)) + 1
+                ' = y - 2; at x = 648, yNew = y - 3.
+                yNew = y - CInt(ShiftRate * (x / 648))
                 If yNew > 0 And yNew < 487 Then
                     NewImageData(x, y) = ImageData(x, yNew)
                 Else
@@ -1376,8 +1390,8 @@ Public Class MainForm
         SaveFileDialog1.OverwritePrompt = True
         If SaveFileDialog1.ShowDialog <> DialogResult.Cancel Then
             SnapShotFileName = SaveFileDialog1.FileName
-            n = InStr(SnapShotFileName, ".")
-            ' Everything from the first '.' onward is dropped, including a dot in a folder name.
+            n = InStrRev(SnapShotFileName, ".")
+            ' Everything from the last '.' onward is dropped.
             If n > 0 Then SnapShotFileName = Mid(SnapShotFileName, 1, n - 1)
         Else
             SnapShotFileName = ""

@@ -27,10 +27,17 @@ Public Class SliderDialog
     End Sub
 
     ''' <summary>
-    ''' Done carries DialogResult.OK, so the dialog closes once this handler returns. CUInt throws
-    ''' on empty, non-numeric or negative text, and limits assigned before that box stay changed.
+    ''' Done carries DialogResult.OK, so the dialog closes once this handler returns, unless a box
+    ''' holds no number of 0 or more: then no limit changes and the dialog stays open.
     ''' </summary>
     Private Sub btnAcceptSlider_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAcceptSlider.Click
+        For Each Box As TextBox In Controls.OfType(Of TextBox)()
+            If Not IsNumeric(Box.Text) OrElse CDbl(Box.Text) < 0 Then
+                MsgBox("Values must be numbers of 0 or more")
+                DialogResult = Windows.Forms.DialogResult.None
+                Exit Sub
+            End If
+        Next
 
         'assign the new band limits to the global variables
         MainForm.BandLowLimit(1) = CUInt(Band1Low.Text)
