@@ -66,6 +66,10 @@ Public Class ElleDorSpecTests
         ' Strip: 5000 Å (columns 40-43) is one quarter along blue to green, so green and blue.
         Dim Strip As Color = Pixel(Window, "ColoredData", 41, 60)
         Assert.True(Strip.R = 0 AndAlso Strip.G > 0 AndAlso Strip.B > 0, Strip.ToString())
+        ' A blank frame has no spectrum to scale: the trace lies flat on the lower guide line.
+        Click(Window, "File I/O > Load SBIG Format Image", Enter(Sbig("blank.SBIG", Function(Column, Row) 100)))
+        Assert.Equal(Grey(0), Pixel(Window, "PicData", 200, 60))
+        Assert.NotEqual(Color.FromArgb(255, 0, 0), Pixel(Window, "GraphData", 324, 130))
     End Sub
 
     <Fact>
@@ -88,12 +92,16 @@ Public Class ElleDorSpecTests
 
     <Fact>
     Public Sub LoadFitsImageReadsTheFixedFileAndWritesItsHeader()
-        Fits("C:\Images12\VBTest\Sample.fit", 640, 480, Function(Column, Row) Column Mod 256)
+        Click(Window, "File I/O > Load Fits Image", Says("C:\Images12\VBTest\Sample.fit was not found"))
+        ' A header of 36 cards fills its block exactly, and the pixels follow it with no padding.
+        Fits("C:\Images12\VBTest\Sample.fit", 640, 480, Function(Column, Row) Column Mod 256, 30)
         Click(Window, "File I/O > Load Fits Image")
-        ' Picture column 200 holds file column 199.
+        ' Picture column 200 holds file column 199, drawn with Background 0 and Range 256 taken
+        ' from the frame: 199 / (256 / 255) = 198.2.
         Assert.StartsWith(" 200,  60=  199", ReadOut(200, 60))
+        Assert.Equal(Grey(198), Pixel(Window, "PicData", 200, 60))
         Assert.StartsWith(" 1: SIMPLE  = T", File.ReadAllText("C:\Images12\VBTest\FitsHeader.txt"))
-        Assert.Contains(" 6: END", File.ReadAllText("C:\Images12\VBTest\FitsHeader.txt"))
+        Assert.Contains(" 36: END", File.ReadAllText("C:\Images12\VBTest\FitsHeader.txt"))
     End Sub
 
     <Fact>
@@ -108,14 +116,21 @@ Public Class ElleDorSpecTests
     End Sub
 
     <Fact>
-    Public Sub ShowCropDialogWarnsOfBandsWithoutHeight()
+    Public Sub ShowCropDialogWarnsOfBandsWithoutHeightAndKeepsTheSettings()
         LoadSpectrum()
-        Click(Window, "Tools > Show Crop Dialog", Fill("Done", "txtSlider1", "60", "txtSlider2", "60", "txtSlider3", "20", "txtSlider4", "20"),
-              Says("Bottom of star crop region must be greater value than top!"),
+        Click(Window, "Tools > Show Crop Dialog", Fill("Done", "txtSlider1", "60", "txtSlider2", "50", "txtSlider5", "300"),
+              Says("Bottom of star crop region must be greater value than top!"))
+        Click(Window, "Tools > Show Crop Dialog", Fill("Done", "txtSlider3", "20", "txtSlider4", "20"),
               Says("Bottom of background crop region must be greater value than top!"))
-        ' The settings are kept and used all the same: the slice is row 60 less row 20.
-        Assert.Equal({"60", "60", "20", "20"}, File.ReadAllLines("CropData.txt").Take(4))
-        Assert.StartsWith(" 349,  60=  3580       Slice Value =  3480", ReadOut(349, 60))
+        ' The settings from before the dialog are kept, saved and used.
+        Assert.Equal({"55", "65", "0", "0", "349.0000"}, File.ReadAllLines("CropData.txt").Take(5))
+        Assert.Equal(" 349,  60=  3580       Slice Value =  3480   Wavelength (A) = 5460.0", ReadOut(349, 60))
+        ' A box that holds no number keeps the dialog open and changes nothing.
+        Click(Window, "Tools > Show Crop Dialog", Sub(Dialog)
+                                                        Fill("Done", "txtSlider1", "50", "txtSlider6", "")(Dialog)
+                                                        Fill("Cancel")(Dialog)
+                                                    End Sub, Says("Values must be numbers of 0 or more"))
+        Assert.Equal("55", File.ReadAllLines("CropData.txt")(0))
     End Sub
 
     <Fact>
@@ -132,15 +147,16 @@ Public Class ElleDorSpecTests
         Click(Window, "File I/O > Load SBIG Format Image", Enter(Sbig("rows.SBIG", Function(Column, Row) 1000 + Row)))
         Click(Window, "Tools > Small Spectral Rotation", Enter("6"), Says("Shift rate must be no greater than +/- 5!"))
         Assert.StartsWith(" 648,  50=  1049", ReadOut(648, 50))
-        ' Row y takes row y + 1 - CInt(4 × x / 648): one down at the left, three up at the right.
+        Click(Window, "Tools > Small Spectral Rotation", Fill("Cancel"))
+        ' Row y takes row y - CInt(4 × x / 648): unmoved at the left, four down at the right.
         Click(Window, "Tools > Small Spectral Rotation", Enter("4"))
-        Assert.StartsWith(" 1,  50=  1050", ReadOut(1, 50))
-        Assert.StartsWith(" 648,  50=  1046", ReadOut(648, 50))
+        Assert.StartsWith(" 1,  50=  1049", ReadOut(1, 50))
+        Assert.StartsWith(" 648,  50=  1045", ReadOut(648, 50))
         ' The shifted frame is what a save writes.
         Click(Window, "File I/O > Save SBIG Format Image", Enter(Path.Combine(Folder, "shifted")))
         Dim Image As New SBIGImage
         Image.OpenImage(Path.Combine(Folder, "shifted.SBIG"))
-        Assert.Equal(1046, CInt(Image.PixelData(647 + 49 * 648)))
+        Assert.Equal(1045, CInt(Image.PixelData(647 + 49 * 648)))
     End Sub
 
     <Fact>
@@ -172,6 +188,12 @@ Public Class ElleDorSpecTests
         Assert.Equal(" 1000", Find(Window, "PixelData").Text)
         ' (2090 - 1000) / 20 = 54.5 at column 200.
         Assert.Equal(Grey(54), Pixel(Window, "PicData", 200, 60))
+        ' A box that holds no number keeps the dialog open and changes neither value.
+        Click(Window, "Display > Adjust Contrast", Sub(Dialog)
+                                                         Fill("Do It!", "txtBackground", "900", "txtRange", "")(Dialog)
+                                                         Fill("Cancel")(Dialog)
+                                                     End Sub, Says("Values must be numbers of 0 or more"))
+        Assert.Equal(Grey(54), Pixel(Window, "PicData", 200, 60))
     End Sub
 
     Private Sub Link()
@@ -183,6 +205,10 @@ Public Class ElleDorSpecTests
     <Fact>
     Public Sub EstablishLinkWithoutACameraSaysSo()
         Click(Window, "ST-i Camera > Establish Link", Says("No camera was found"))
+        ' The driver opens, but no camera answers on the link.
+        Environment.SetEnvironmentVariable("SBIG_CAMERA_SCENE", Path.Combine(Folder, "missing.SBIG"))
+        Click(Window, "ST-i Camera > Establish Link", Says("No camera was found"))
+        Assert.NotEqual("Link Established", Find(Window, "PixelData").Text)
     End Sub
 
     <Fact>

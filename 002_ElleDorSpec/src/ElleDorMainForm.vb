@@ -50,7 +50,10 @@ Public Class ElleDorMainForm
             MessageBox.Show("No camera was found")
             Exit Sub
         End Try
-        SBIGcam.EstablishLink()
+        If Not SBIGcam.EstablishLink() Then
+            MessageBox.Show("No camera was found")
+            Exit Sub
+        End If
         PixelData.Text = "Link Established"
     End Sub
 
@@ -124,6 +127,7 @@ Public Class ElleDorMainForm
     Private Sub PicData_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PicData.MouseMove
         'Shows the x and y pixel values and data value when in the realtime image is passed over
 
+        ObjGraphData?.Dispose()
         ObjGraphData = Graphics.FromImage(m_GraphData)
         ' Wavelength is shown only when both pixel edges fall within 3800–11200 Å, the same test
         ' used for binning and export.
@@ -224,11 +228,20 @@ Public Class ElleDorMainForm
         Dim PixelVal As Long
         Dim HeaderWrite As StreamWriter
 
+        If Not File.Exists("C:\Images12\VBTest\Sample.fit") Then
+            MessageBox.Show("C:\Images12\VBTest\Sample.fit was not found")
+            Exit Sub
+        End If
         FitCard = File.Open("C:\Images12\VBTest\Sample.fit", FileMode.Open)
 
-        ' FITS headers are 80-byte cards; reading stops after the card starting with END.
+        ' FITS headers are 80-byte cards; reading stops after the card starting with END, or at
+        ' the end of a file that has none.
         Do Until EndLine
-            FitCard.Read(HeaderBuffer, 0, 80)
+            If FitCard.Read(HeaderBuffer, 0, 80) = 0 Then
+                FitCard.Close()
+                MessageBox.Show("There was a problem opening the file - was it .FITS?")
+                Exit Sub
+            End If
             LineCount = LineCount + 1
             For XPixel = 0 To 79
                 strLine = strLine + Chr(HeaderBuffer(XPixel))
@@ -241,10 +254,11 @@ Public Class ElleDorMainForm
         Loop
 
         ' The header is padded to a multiple of 2880 bytes, so the rest of the block is skipped.
-        ' Example: 10 cards are 800 bytes, so 2080 more are read and discarded.
+        ' Example: 10 cards are 800 bytes, so 2080 more are read and discarded; 36 cards fill the
+        ' block and nothing is.
         LineCount = LineCount * 80
         SkipSize = LineCount Mod 2880
-        SkipSize = 2880 - SkipSize
+        SkipSize = (2880 - SkipSize) Mod 2880
         FitCard.Read(HeaderBuffer, 0, SkipSize)
         YPixel = 0
         ' Reads up to 480 rows of 640 big-endian 16-bit pixels, 1280 bytes per row, into rows
@@ -269,6 +283,10 @@ Public Class ElleDorMainForm
         HeaderWrite = New StreamWriter("C:\Images12\VBTest\FitsHeader.txt")
         HeaderWrite.Write(Headers)
         HeaderWrite.Close()
+        ' The picture shows the frame's 640 columns and its first 121 rows.
+        ImageHeight = 121
+        ImageWidth = 640
+        autocontrast()
         ShowCropBars = True
         RedrawImage(1)
         ShowTheGraph()
@@ -392,19 +410,19 @@ FND1:
         Dim SpectralShift As Single
         Dim SpectralString As String
         SpectralString = InputBox("Enter Shift at Right Edge (minus shifts pixels up)", "Spectral Shift", "0.0")
+        If Not IsNumeric(SpectralString) Then Exit Sub
         SpectralShift = CSng(SpectralString)
         If Math.Abs(SpectralShift) > 5 Then
             MsgBox("Shift rate must be no greater than +/- 5!")
             Exit Sub
         End If
 
-        ' Only rows 6–115 are moved; with the ±5 limit and the +1 this keeps YShifted within
-        ' 1–121.
+        ' Only rows 6–115 are moved; with the ±5 limit this keeps YShifted within 1–120.
         For YPixel = 6 To 115
             For XPixel = 1 To 648
                 ' The shift grows linearly across the columns. Example: shift 4 at column 324
                 ' moves the row by CInt(2) = 2.
-                YShifted = YPixel - CInt(SpectralShift * (XPixel / 648.0F)) + 1
+                YShifted = YPixel - CInt(SpectralShift * (XPixel / 648.0F))
                 ' Results go to NewImageData first so no row is read after being overwritten.
                 NewImageData(XPixel, YPixel) = ImageData(XPixel, YShifted)
             Next
@@ -550,6 +568,7 @@ FND1:
         ShowCropBars = True
         RedrawImage(1)
 
+        ObjGraphData?.Dispose()
         ObjGraphData = Graphics.FromImage(m_GraphData)
         ObjGraphData.Clear(GraphData.BackColor)
 
@@ -579,7 +598,8 @@ FND1:
             Next
         End If
 
-        ScaleFactor = 0
+        ' A frame with no net signal keeps the scale 1, so its trace lies flat.
+        ScaleFactor = 1
         For YPixel = 1 To 648
             If StarStripe(YPixel) - BackgroundStripe(YPixel) > ScaleFactor Then ScaleFactor = StarStripe(YPixel) - BackgroundStripe(YPixel)
         Next
@@ -609,6 +629,7 @@ FND1:
         GraphInit = True
         CalcBins()
 
+        ObjGraphData?.Dispose()
         ObjGraphData = Graphics.FromImage(m_BinnedData)
         ObjGraphData.Clear(BinnedData.BackColor)
         ObjGraphData.DrawLine(GreenPen, 1, 5, 290, 5)
@@ -633,18 +654,22 @@ FND1:
         BinnedData.Refresh()
         GraphInit = True
         ShowColors()
+        ObjGraphData?.Dispose()
         ObjGraphData = Graphics.FromImage(m_GraphData)
     End Sub
 
     Private Sub ShowCropDialogToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowCropDialogToolStripMenuItem.Click
         LoadCropData()
         If SliderDialog.ShowDialog() = DialogResult.OK Then
+            ' A band warned of brings back the settings from before the dialog.
             If PSlider2 <= PSlider1 Then
                 MsgBox("Bottom of star crop region must be greater value than top!")
+                LoadCropData()
             End If
             If PSlider3 <> 0 Then
                 If PSlider4 <= PSlider3 Then
                     MsgBox("Bottom of background crop region must be greater value than top!")
+                    LoadCropData()
                 End If
             End If
             HgCalLine = PSlider5
@@ -847,6 +872,7 @@ FND1:
         Dim XVal As Single
         Dim DetRed As Single
 
+        ObjGraphData?.Dispose()
         ObjGraphData = Graphics.FromImage(m_ColoredData)
         ObjGraphData.Clear(ColoredData.BackColor)
 
@@ -880,6 +906,7 @@ FND1:
             ColoredPen = New Pen(ColoredFeature, 1)
 
             ObjGraphData.DrawLine(ColoredPen, XIdent + 4, 1, XIdent + 4, 121)
+            ColoredPen.Dispose()
         Next
         ObjGraphData.DrawImage(m_ColoredData, 0, 0)
         ColoredData.Image = m_ColoredData
@@ -887,6 +914,7 @@ FND1:
     End Sub
 
     Private Sub ColoredData_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ColoredData.MouseMove
+        ObjGraphData?.Dispose()
         ObjGraphData = Graphics.FromImage(m_BinnedData)
         ' Each bin is 4 pixels wide, so e.X \ 4 is the bin. Dividing the 0–250 normalised value by
         ' about 2.5 gives a 0–100 scale.

@@ -12,9 +12,17 @@ Public Class SliderDialog
     End Sub
 
     ''' <summary>
-    ''' Only Done writes values back, so Cancel leaves the main form's settings unchanged.
+    ''' Only Done writes values back, so Cancel leaves the main form's settings unchanged. A box
+    ''' that holds no number of 0 or more changes nothing and keeps the dialog open.
     ''' </summary>
     Private Sub btnAcceptSlider_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAcceptSlider.Click
+        For Each Box As TextBox In Controls.OfType(Of TextBox)()
+            If Not IsNumeric(Box.Text) OrElse CDbl(Box.Text) < 0 Then
+                MsgBox("Values must be numbers of 0 or more")
+                DialogResult = Windows.Forms.DialogResult.None
+                Exit Sub
+            End If
+        Next
         ElleDorMainForm.PSlider1 = txtSlider1.Text
         ElleDorMainForm.PSlider2 = txtSlider2.Text
         ElleDorMainForm.PSlider3 = txtSlider3.Text
