@@ -214,7 +214,7 @@ Public Class MainForm
 
     End Sub
     Private Sub ContinuousUpdateToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ContinuousUpdateToolStripMenuItem.Click
-        Dim InputString As String, TimerSW As New Stopwatch
+        Dim TimerSW As New Stopwatch
         Dim x As Long, y As Long
 
 
@@ -323,8 +323,8 @@ Public Class MainForm
     ''' their factors.
     ''' </summary>
     Private Sub RedrawImage(ByVal ColorPlane As Integer)
-        Dim ColorLookup(255) As Color, j, ColorValue As Integer, RawLum As Single, L As Single, b As Byte, R As Single
-        Dim UseColor As Drawing.Color, RawBlue, RawGreen, RawRed As Single, Difference As Single, Back, RNG As Single
+        Dim ColorLookup(255) As Color, j, ColorValue As Integer, RawLum As Single, L As Single
+        Dim UseColor As Drawing.Color, RawBlue, RawGreen, RawRed As Single, Back, RNG As Single
         Dim ModRed, ModGreen, ModBlue As Byte
         For j = 0 To 255
             ColorLookup(j) = Drawing.Color.FromArgb(j, j, j)
@@ -441,7 +441,7 @@ Public Class MainForm
     Private Sub LoadFitsImage(ByVal ImageFileName)
         Dim HeaderData(2879) As Byte, CharString As String, ByteString As String
         Dim FileStream As System.IO.FileStream
-        Dim CharacterNumber As Integer, WordNumber As Integer, datalength As Integer, column As Integer, row As Integer
+        Dim CharacterNumber As Integer, WordNumber As Integer, column As Integer, row As Integer
         Dim ImBytes(1295) As Byte, Found As Boolean, word As Long
 
         ' File.Open is outside the Try, so a missing or locked file throws to the caller rather
@@ -533,7 +533,7 @@ Public Class MainForm
     ''' brightest of R, G, B per pixel.
     ''' </summary>
     Private Sub autocontrast(ByVal ColorPlane As Integer)
-        Dim HistoString As String, N, A, Sum, Thresh, Value, R, G, B As Long, SumThresh As Long
+        Dim N, A, Sum, Thresh, Value, B As Long, SumThresh As Long
 
 
         For A = 0 To 4096
@@ -624,11 +624,6 @@ Public Class MainForm
 
         BackTextBox.Text = Format(Background, "#####0")
         RangeTextBox.Text = Format(Range, "######")
-
-        HistoString = "Histogram Data" & TWrap
-        For A = 0 To 32
-            HistoString = HistoString + Str(A) & "   " & Str(Histogram(A)) & TWrap
-        Next
 
 
     End Sub
@@ -782,7 +777,7 @@ Public Class MainForm
     ''' </summary>
     Private Sub ProcessSavedImages()
         Dim z, x, y, band, n, fileindex As Integer
-        Dim FileNumberString, FileString, Extension As String
+        Dim FileNumberString, Extension As String
         Dim TimerSW As New Stopwatch
 
         ' The series follows the file last opened, whose name ends in three digits before its
@@ -946,8 +941,8 @@ Public Class MainForm
     End Sub
 
     Private Sub SaveStackedImageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveStackedImageToolStripMenuItem.Click
-        Dim ImageHeader As String, CX, CY As Integer, Red, Green, Blue, Grayscale As Single, CW As UInt16
-        Dim ImageArray(647, 485) As UInt16, CR As Single, CB, CG As UInt16, CGR As Single, LumMod As Single, RCS As UInt16
+        Dim ImageHeader As String, CX, CY As Integer, Red, Green, Blue, Grayscale As Single
+        Dim CR As Single, CB, CG As UInt16, LumMod As Single, RCS As UInt16
 
         Dim MyNow As Date = Now()
         Dim Mydate As Date
@@ -1410,8 +1405,7 @@ Public Class MainForm
     ''' band number + ".SBIG", for example "scan" + "003" + ".SBIG".
     ''' </summary>
     Private Sub SaveSnapShots(ByRef Snapshot As Integer)
-        Dim ImageHeader As String, CX, CY As Single, Red, Green, Blue, Grayscale As Single, CW As UInt16
-        Dim ImageArray(647, 485) As UInt16, CR, CB, CG, CGR As Single, LumMod As Single, RCS As UInt16
+        Dim ImageHeader As String
 
         Dim MyNow As Date = Now()
         Dim Mydate As Date
@@ -1422,7 +1416,6 @@ Public Class MainForm
         Mydate = TimeOfDay() ' current time of day
 
         Background = BackTextBox.Text
-        CR = Background
         RedScaleFactor = RedTextBox.Text
         GreenScaleFactor = GreenTextBox.Text
         BlueScaleFactor = BlueTextBox.Text

@@ -765,8 +765,6 @@ FND1:
 
         WriteString = ""
         BinSum = 0
-        Dim Passed As Boolean
-        Passed = False
         BinStart = 3950
         BinEnd = 4050
         BinIdent = 0
@@ -870,7 +868,6 @@ FND1:
     Private Sub ShowColors()
         Dim XIdent As Integer
         Dim XVal As Single
-        Dim DetRed As Single
 
         ObjGraphData?.Dispose()
         ObjGraphData = Graphics.FromImage(m_ColoredData)
@@ -887,18 +884,14 @@ FND1:
                 XVal = (XVal - 4500) / 1750
                 If XVal <= 1 / 2 Then
                     If XVal <= 1 / 4 Then
-                        DetRed = 1020.0 * XVal * NormBinData(XIdent \ 4) / 256
                         ColoredFeature = Color.FromArgb(0, CByte(1020.0 * XVal * NormBinData(XIdent \ 4) / 256), CByte(255 * NormBinData(XIdent \ 4) / 256.0))
                     Else
-                        DetRed = 1020.0 * (1 / 2 - XVal) * NormBinData(XIdent \ 4) / 256
                         ColoredFeature = Color.FromArgb(0, CByte(255 * NormBinData(XIdent \ 4) / 256.0), CByte(1020.0 * (1 / 2 - XVal) * NormBinData(XIdent \ 4) / 256))
                     End If
                 Else
                     If XVal <= 3 / 4 Then
-                        DetRed = 1020.0 * (XVal - 1 / 2) * NormBinData(XIdent \ 4) / 256
                         ColoredFeature = Color.FromArgb(CByte(1020.0 * (XVal - 1 / 2) * NormBinData(XIdent \ 4) / 256), CByte(255 * NormBinData(XIdent \ 4) / 256.0), 0)
                     Else
-                        DetRed = 1020.0 * (1.0 - XVal) * NormBinData(XIdent \ 4) / 256
                         ColoredFeature = Color.FromArgb(CByte(255 * NormBinData(XIdent \ 4) / 256.0), CByte(1020.0 * (1.0 - XVal) * NormBinData(XIdent \ 4) / 256), 0)
                     End If
                 End If
