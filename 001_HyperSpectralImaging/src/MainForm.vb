@@ -169,7 +169,7 @@ Public Class MainForm
             SBIGcam.ReadoutMode = ReadoutModes.RM_1x1
             ' The light frame is read into ImageData first, and the dark frame is then subtracted
             ' in place.
-            SBIGcam.GrabImage(CamImage, CType(0, SBIGDarkFrame))
+            SBIGcam.GrabImage(CamImage, SBIGDarkFrame.NoDarkFrame)
             ImageHeight = CamImage.Height
             ImageWidth = CamImage.Width
             ' Rows follow the camera's reported height, but columns are fixed at 648. The 1×1
@@ -184,7 +184,7 @@ Public Class MainForm
 
             OutputText.Text = "Taking Dark Frame"
             OutputText.Refresh()
-            SBIGcam.GrabImage(CamImage, CType(1, SBIGDarkFrame))
+            SBIGcam.GrabImage(CamImage, SBIGDarkFrame.DoDarkFrame)
             For j = 0 To ImageHeight - 1
                 For i = 0 To 647
                     ' The 100 pedestal keeps pixels slightly darker than the dark frame above
@@ -235,7 +235,7 @@ Public Class MainForm
         SBIGcam.ReadoutMode = ReadoutModes.RM_1x1
         ' The dark frame is taken once, with the exposure time last used, and subtracted from
         ' every frame.
-        SBIGcam.GrabImage(CamImage, CType(1, SBIGDarkFrame))
+        SBIGcam.GrabImage(CamImage, SBIGDarkFrame.DoDarkFrame)
         ImageHeight = CamImage.Height
         ImageWidth = CamImage.Width
         For y = 0 To ImageHeight - 1
@@ -252,7 +252,7 @@ Public Class MainForm
             OutputText.Text = "Starting Exposure " & Str(FrameCounter)
             OutputText.Refresh()
 
-            SBIGcam.GrabImage(CamImage, CType(0, SBIGDarkFrame))
+            SBIGcam.GrabImage(CamImage, SBIGDarkFrame.NoDarkFrame)
 
             For y = 0 To ImageHeight - 1
                 For x = 0 To 647
@@ -634,7 +634,7 @@ Public Class MainForm
         If SaveFileDialog1.ShowDialog <> DialogResult.Cancel Then
             ' Saves CamImage, the last grabbed or opened frame, with ".SBIG" appended to the
             ' chosen name.
-            CamImage.SaveImage(SaveFileDialog1.FileName & ".SBIG", CType(1, SBIGImageFormat))
+            CamImage.SaveImage(SaveFileDialog1.FileName & ".SBIG", SBIGImageFormat.SBIGSBI)
         End If
 
 
@@ -1111,7 +1111,7 @@ Public Class MainForm
                 ' Close the file
                 If Not BW Is Nothing Then
 
-                    CType(BW, IDisposable).Dispose()
+                    BW.Dispose()
                 End If
             End Try
         End If
@@ -1217,9 +1217,8 @@ Public Class MainForm
                 FocusMode = True
                 SBIGcam.FastReadout = False
                 SBIGcam.ReadoutMode = ReadoutModes.RM_1x1
-                ' One dark frame is taken before the series and reused for every exposure; the
-                ' status text pairs value 1 with the dark frame.
-                SBIGcam.GrabImage(CamImage, CType(1, SBIGDarkFrame))
+                ' One dark frame is taken before the series and reused for every exposure.
+                SBIGcam.GrabImage(CamImage, SBIGDarkFrame.DoDarkFrame)
                 ImageHeight = CamImage.Height
                 ImageWidth = CamImage.Width
                 For y = 0 To ImageHeight - 1
@@ -1238,7 +1237,7 @@ Public Class MainForm
 
                     FileNameString = FileName & FileNumberString
 
-                    SBIGcam.GrabImage(CamImage, CType(0, SBIGDarkFrame))
+                    SBIGcam.GrabImage(CamImage, SBIGDarkFrame.NoDarkFrame)
 
                     For y = 0 To ImageHeight - 1
                         For x = 0 To 647
@@ -1261,7 +1260,7 @@ Public Class MainForm
 
                     ' The file is saved from CamImage, so the dark subtraction written into
                     ' ImageData is not in it.
-                    CamImage.SaveImage(FileNameString & ".SBIG", CType(1, SBIGImageFormat))
+                    CamImage.SaveImage(FileNameString & ".SBIG", SBIGImageFormat.SBIGSBI)
 
                     OutputText.Text = FileNameString & ".SBIG saved"
                     OutputText.Refresh()
@@ -1503,7 +1502,7 @@ Public Class MainForm
             ' Close the file
             If Not BW Is Nothing Then
 
-                CType(BW, IDisposable).Dispose()
+                BW.Dispose()
             End If
         End Try
 

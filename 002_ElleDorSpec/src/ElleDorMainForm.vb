@@ -171,7 +171,7 @@ Public Class ElleDorMainForm
         Dim PaletteColors(255) As Color
         Dim YPixel, XPixel, YVal As Integer
         Dim GreenFeature, RedFeature As Color
-        Dim CalcVal As Object
+        Dim CalcVal As Single
         Dim DataRange As Single
 
         RedFeature = Color.FromArgb(255, 0, 0)
@@ -460,7 +460,7 @@ FND1:
             PixelData.Refresh()
 
             SBIGcam.FastReadout = False
-            SBIGcam.ReadoutMode = CInt(Aplegen.CameraLib.ReadoutModes.RM_1X1)
+            SBIGcam.ReadoutMode = Aplegen.CameraLib.ReadoutModes.RM_1X1
             SBIGcam.GrabImage(CamImage, Aplegen.CameraLib.SBIGDarkFrame.NoDarkFrame)
             ImageHeight = CamImage.Height
             ImageWidth = CamImage.Width
@@ -514,7 +514,7 @@ FND1:
             FocusMode = True
 
             SBIGcam.FastReadout = False
-            SBIGcam.ReadoutMode = CInt(Aplegen.CameraLib.ReadoutModes.RM_1X1)
+            SBIGcam.ReadoutMode = Aplegen.CameraLib.ReadoutModes.RM_1X1
             ' The dark frame is taken once here and reused for every frame of the loop.
             SBIGcam.GrabImage(CamImage, Aplegen.CameraLib.SBIGDarkFrame.DoDarkFrame)
             ImageHeight = CamImage.Height
