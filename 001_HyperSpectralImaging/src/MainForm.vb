@@ -109,7 +109,7 @@ Public Class MainForm
         ShiftRate = 0.0
 
         ' Default bands are six columns wide, band i spanning 75i..75i + 5, so band 8 is 600..605.
-        ' LoadCropData falls back to the same values.
+        ' LoadBandLimitData falls back to the same values.
         For i = 1 To 8
             BandLowLimit(i) = i * 75
         Next
@@ -539,33 +539,33 @@ Public Class MainForm
         For A = 0 To 4096
             Histogram(A) = 0
         Next
-        For X = 1 To ImageHeight
+        For Y = 1 To ImageHeight
 
 
             For A = 1 To ImageWidth
 
                 Select Case ColorPlane
                     Case 0
-                        Value = ImageData(A, X)
+                        Value = ImageData(A, Y)
 
 
                     Case 1
-                        Value = HypImageData(1, A, X)
+                        Value = HypImageData(1, A, Y)
 
                     Case 2
-                        Value = HypImageData(3, A, X)
+                        Value = HypImageData(3, A, Y)
 
                     Case 3
-                        Value = HypImageData(5, A, X)
+                        Value = HypImageData(5, A, Y)
 
                     Case 4
-                        Value = HypImageData(7, A, X)
+                        Value = HypImageData(7, A, Y)
 
                     Case 5
                         B = 0
-                        If (BlueImageData(A, X) > B) Then B = BlueImageData(A, X)
-                        If (GreenImageData(A, X) > B) Then B = GreenImageData(A, X)
-                        If (RedImageData(A, X) > B) Then B = RedImageData(A, X)
+                        If (BlueImageData(A, Y) > B) Then B = BlueImageData(A, Y)
+                        If (GreenImageData(A, Y) > B) Then B = GreenImageData(A, Y)
+                        If (RedImageData(A, Y) > B) Then B = RedImageData(A, Y)
                         Value = B
 
 
@@ -740,7 +740,7 @@ Public Class MainForm
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbort.Click
+    Private Sub btnAbort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbort.Click
         ' The running loops see this on their next pass, after their DoEvents call.
         FocusMode = False
     End Sub
@@ -1509,8 +1509,8 @@ Public Class MainForm
         FileIOTextBox.Text = FileName & " saved"
     End Sub
 
-    Private Sub SaveCropData()
-        Dim cropfile As System.IO.StreamWriter, FileName As String, i As Integer
+    Private Sub SaveBandLimitData()
+        Dim BandLimitFile As System.IO.StreamWriter, FileName As String, i As Integer
 
         SaveFileDialog1.Title = "Specify Binned Text File Name"
         SaveFileDialog1.Filter = "Text Files (*.txt)|*.txt"
@@ -1520,14 +1520,14 @@ Public Class MainForm
         ' shown.
         FileName = "BandLimitData.txt"
         If FileName <> "" Then
-            cropfile = New System.IO.StreamWriter(FileName)
+            BandLimitFile = New System.IO.StreamWriter(FileName)
             For i = 1 To 8
-                cropfile.WriteLine(Format(BandLowLimit(i), "####0"))
+                BandLimitFile.WriteLine(Format(BandLowLimit(i), "####0"))
             Next
             For i = 1 To 8
-                cropfile.WriteLine(Format(BandHighLimit(i), "####0"))
+                BandLimitFile.WriteLine(Format(BandHighLimit(i), "####0"))
             Next
-            cropfile.Close()
+            BandLimitFile.Close()
         End If
         FileIOTextBox.Text = FileName & " saved"
     End Sub
@@ -1536,20 +1536,20 @@ Public Class MainForm
     ''' Reads 8 low limits, then 8 high limits, one per line, from BandLimitData.txt in the current
     ''' directory. If the file is missing, the MainForm_Load defaults are used.
     ''' </summary>
-    Private Sub LoadCropData()
-        Dim cropfile As System.IO.StreamReader, FileName As String, i As Integer
+    Private Sub LoadBandLimitData()
+        Dim BandLimitFile As System.IO.StreamReader, FileName As String, i As Integer
 
         FileName = "BandLimitData.txt"
         If System.IO.File.Exists(FileName) Then
-            cropfile = New System.IO.StreamReader(FileName)
+            BandLimitFile = New System.IO.StreamReader(FileName)
             For i = 1 To 8
-                BandLowLimit(i) = CInt(cropfile.ReadLine())
+                BandLowLimit(i) = CInt(BandLimitFile.ReadLine())
             Next
             For i = 1 To 8
-                BandHighLimit(i) = CInt(cropfile.ReadLine())
+                BandHighLimit(i) = CInt(BandLimitFile.ReadLine())
             Next
 
-            cropfile.Close()
+            BandLimitFile.Close()
         Else
             For i = 1 To 8
                 BandLowLimit(i) = i * 75
@@ -1562,7 +1562,7 @@ Public Class MainForm
 
     Private Sub SetBandsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetBandsToolStripMenuItem.Click
         Dim i As Integer
-        LoadCropData()
+        LoadBandLimitData()
         If (SliderDialog.ShowDialog = System.Windows.Forms.DialogResult.OK) Then
             For i = 1 To 8
                 ' These checks only warn; the loop continues and the values are saved unchanged.
@@ -1572,7 +1572,7 @@ Public Class MainForm
                 If BandHighLimit(i) > 648 Then MsgBox("Values must be less than 649")
                 If BandLowLimit(i) > 648 Then MsgBox("Values must be less than 649")
             Next
-            SaveCropData()
+            SaveBandLimitData()
         End If
 
     End Sub

@@ -756,8 +756,8 @@ FND1:
         Dim WriteString As String
         Dim BinIdent, XPixel As Integer
         ' Times the binning pass; the result goes to the hidden txtTime box.
-        Dim binary_search As New System.Diagnostics.Stopwatch()
-        binary_search.Start()
+        Dim BinTimer As New System.Diagnostics.Stopwatch()
+        BinTimer.Start()
 
         For XPixel = 0 To 75
             BinData(XPixel) = 0
@@ -809,8 +809,8 @@ FND1:
                 End If
             End If
         Next
-        binary_search.Stop()
-        txtTime.Text = Str(binary_search.Elapsed.TotalMilliseconds)
+        BinTimer.Stop()
+        txtTime.Text = Str(BinTimer.Elapsed.TotalMilliseconds)
 
 
         ' Only bins 0–70 (4000–11000 Å) are clamped and scaled. The tallest maps to 250 so the
