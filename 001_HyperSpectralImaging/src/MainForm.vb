@@ -438,7 +438,7 @@ Public Class MainForm
         End If
     End Sub
 
-    Private Sub LoadFitsImage(ByVal ImageFileName)
+    Private Sub LoadFitsImage(ByVal ImageFileName As String)
         Dim HeaderData(2879) As Byte, CharString As String, ByteString As String
         Dim FileStream As System.IO.FileStream
         Dim CharacterNumber As Integer, WordNumber As Integer, column As Integer, row As Integer
@@ -603,8 +603,7 @@ Public Class MainForm
             Sum = Sum + Histogram(A)
 
             If Sum >= SumThresh Then
-                Value = A * 16 - Background
-                Range = Value
+                Range = A * 16 - Background
                 Exit For
             End If
         Next
@@ -612,10 +611,7 @@ Public Class MainForm
 
         ' Range is raised to 256 when it comes out at 255 or less. This also keeps RedrawImage's
         ' divisor, Range / 255, above zero.
-        If Range > 255 Then
-        Else
-            Range = 256
-        End If
+        If Range < 256 Then Range = 256
 
         ' These mirror the values into the shared fields that mnuAdjustContrast_Click exchanges
         ' with AdjustContrastDialog.

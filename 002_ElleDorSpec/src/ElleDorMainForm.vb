@@ -307,7 +307,6 @@ Public Class ElleDorMainForm
         Dim HVal As Integer
         Dim RangeFin As Long
         Dim ReadData As Long
-        Dim ReadDarkData As Long
 
         For Count = 0 To 1024
             Histogram(Count) = 0
@@ -331,10 +330,9 @@ Public Class ElleDorMainForm
             CutValue = CutValue + Histogram(Count)
             If CutValue >= BackgroundFin Then
                 Background = Count * 64
-                GoTo FND0
+                Exit For
             End If
         Next
-FND0:
 
         CutValue = 0
         RangeFin = (CLng(ImageHeight) * CLng(ImageWidth)) - 100
@@ -342,13 +340,10 @@ FND0:
         For Count = 0 To 510
             CutValue = CutValue + Histogram(Count)
             If CutValue >= RangeFin Then
-                ReadDarkData = Count * 64
-                ReadData = ReadDarkData - Background
-                Range = ReadData
-                GoTo FND1
+                Range = Count * 64 - Background
+                Exit For
             End If
         Next
-FND1:
 
         If Range < 256 Then Range = 256
         OutputText.Text = "Background = " & Str(Background) & "; Range = " & Str(Range)
