@@ -555,7 +555,6 @@ Public Class ElleDorMainForm
 
     Private Sub ShowTheGraph()
 
-        Dim PaletteColors(255) As Color
         Dim AddList As Single
         Dim ScaleFactor As Integer
         Dim XPixel, YPixel As Integer
